@@ -27,6 +27,8 @@ Public Class Form1
     ''' trigger the notice, and 1.00 would not.
     ''' </summary>
     Dim currentversion As Decimal = 1.00
+    ' The server's address, from the apiurl setting of App.config.
+    Dim apiurl As String = Configuration.ConfigurationManager.AppSettings("apiurl")
 
     ''' <summary>
     ''' The key check runs first because every later call sends savedapikey as a header. Without a
@@ -36,7 +38,7 @@ Public Class Form1
         ' Check if API key is stored in the registry
         CheckRegistryForAPIKey()
 
-        If savedapikey.Length = 32 Then
+        If Len(savedapikey) = 32 Then
             PopulateCountries()
             CalculateDays()
             ' Departure may not precede arrival. This rule is re-applied each time arrival
@@ -60,7 +62,7 @@ Public Class Form1
     ''' non-numeric reply, is swallowed.
     ''' </summary>
     Private Sub CheckLatestVersion()
-        Dim uri As New System.Uri("https://travelapi.example/latestversion")
+        Dim uri As New System.Uri(apiurl & "/latestversion")
         Dim request As New RestRequest(uri, Method.Get)
         Dim client As New RestClient()
         Dim response As Task(Of RestResponse) = client.ExecuteAsync(request)
@@ -111,7 +113,7 @@ Public Class Form1
     ''' </summary>
     Private Sub LoadAPI()
 
-        Dim uri As New System.Uri("https://travelapi.example/api/get_userinfoAPI")
+        Dim uri As New System.Uri(apiurl & "/api/get_userinfoAPI")
         Dim request As New RestRequest(uri, Method.Post)
         request.AddHeader("apikey", savedapikey)
         Dim client As New RestClient()
@@ -146,7 +148,7 @@ Public Class Form1
     ''' reset only when the status is not 201.
     ''' </summary>
     Private Sub AddTrip()
-        Dim uri As New System.Uri("https://travelapi.example/api/create_user_trip")
+        Dim uri As New System.Uri(apiurl & "/api/create_user_trip")
         Dim request As New RestRequest(uri, Method.Post)
         request.AddHeader("apikey", savedapikey)
         ' SelectedValue is the "id" column set in PopulateCountries, meaning the two-letter code.
@@ -475,7 +477,7 @@ Public Class Form1
     ''' </summary>
     Private Sub LoadDaysAbroad(_days As Integer)
         rowmode = "days"
-        Dim uri As New System.Uri("https://travelapi.example/api/get_userdays")
+        Dim uri As New System.Uri(apiurl & "/api/get_userdays")
         Dim request As New RestRequest(uri, Method.Post)
         request.AddHeader("apikey", savedapikey)
         request.AddParameter(Of Integer)("days", _days)
@@ -509,7 +511,7 @@ Public Class Form1
     ''' </summary>
     Private Sub ListTrips(_days As Integer)
         rowmode = "trips"
-        Dim uri As New System.Uri("https://travelapi.example/api/get_usertrips")
+        Dim uri As New System.Uri(apiurl & "/api/get_usertrips")
         Dim request As New RestRequest(uri, Method.Post)
         request.AddHeader("apikey", savedapikey)
         request.AddParameter(Of Integer)("days", _days)
@@ -551,7 +553,7 @@ Public Class Form1
     ''' Fills the form from the server's copy of one trip and switches into edit mode.
     ''' </summary>
     Private Sub LoadTrip(_tripid As Integer)
-        Dim uri As New System.Uri("https://travelapi.example/api/get_tripinfo")
+        Dim uri As New System.Uri(apiurl & "/api/get_tripinfo")
         Dim request As New RestRequest(uri, Method.Post)
         request.AddHeader("apikey", savedapikey)
         request.AddParameter(Of Integer)("tripid", _tripid)
@@ -624,7 +626,7 @@ Public Class Form1
     ''' </summary>
     Private Sub btnUpdate_Click(sender As Object, e As EventArgs) Handles btnUpdate.Click
         If cmbcountry.Text <> "" Then
-            Dim uri As New System.Uri("https://travelapi.example/api/update_usertrip")
+            Dim uri As New System.Uri(apiurl & "/api/update_usertrip")
             Dim request As New RestRequest(uri, Method.Post)
             request.AddHeader("apikey", savedapikey)
             request.AddParameter("country", CStr(cmbcountry.SelectedValue))
@@ -692,7 +694,7 @@ Public Class Form1
         ' Only a No answer cancels the deletion.
         If msg <> MsgBoxResult.No Then
             If currenttripid > 0 Then
-                Dim uri As New System.Uri("https://travelapi.example/api/delete_trip")
+                Dim uri As New System.Uri(apiurl & "/api/delete_trip")
                 Dim request As New RestRequest(uri, Method.Post)
                 request.AddHeader("apikey", savedapikey)
                 request.AddParameter(Of Integer)("tripid", currenttripid)
