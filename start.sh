@@ -13,4 +13,4 @@ mono stubs/travelapi/bin/Debug/net48/travelapi.exe "http://127.0.0.1:$port/" &
 server=$!
 trap 'kill $server' EXIT
 until (echo > /dev/tcp/127.0.0.1/$port) 2>/dev/null; do sleep 0.2; done
-MONO_IOMAP=all mono $app/countryapp.exe
+mono $app/countryapp.exe

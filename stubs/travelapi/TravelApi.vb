@@ -80,9 +80,11 @@ Public Module TravelApi
         End If
         If user Is Nothing Then Throw New ArgumentException("Unknown API key")
 
-        Dim form As Specialized.NameValueCollection
+        Dim form As New Specialized.NameValueCollection
         Using reader As New IO.StreamReader(request.InputStream)
-            form = Web.HttpUtility.ParseQueryString(reader.ReadToEnd())
+            For Each pair As String() In reader.ReadToEnd().Split("&"c).Select(Function(p) p.Split("="c))
+                form(WebUtility.UrlDecode(pair(0))) = WebUtility.UrlDecode(pair.ElementAtOrDefault(1))
+            Next
         End Using
         Dim mine As List(Of StoredTrip) = trips.Where(Function(t) t.Owner = CStr(user("apikey"))).ToList()
         Dim trip As StoredTrip = mine.FirstOrDefault(Function(t) CStr(t.Id) = form("tripid"))

@@ -1,0 +1,199 @@
+''' <summary>
+''' One test for each job of Form1 (J1 to J11), then the rules that the jobs rest on. Each shows
+''' Form1 against the travel server stand-in and reads the result from the window or the dialogs.
+''' </summary>
+Public Class JobTests
+    Implements IDisposable
+
+    Private form As Form1
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        form?.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub J1_WithNoKeyStoredAsksAndSavesA32CharacterKey()
+        form = Open(Nothing, {"OK", AlexKey}, {"OK"})
+        Assert.Equal({"Enter your API key:", "API Key Saved: " & AlexKey}, Dialogs)
+        Assert.Equal(AlexKey, My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\CountryDayTracker", "APIKey", Nothing))
+        Assert.Contains("Alex Traveller", Find(Of Label)(form, "lblCurrentUser").Text)
+    End Sub
+
+    <Fact>
+    Public Sub J2_StoredKeyShowsTheRegisteredUserWithoutAsking()
+        form = Open(AlexKey)
+        Assert.Equal("""name"":""Alex Traveller"",""email"":""alex@example.com""", Find(Of Label)(form, "lblCurrentUser").Text)
+        Assert.Empty(Dialogs)
+    End Sub
+
+    <Fact>
+    Public Sub J2_KeyTheServerDoesNotKnowIsClearedAndAskedAgain()
+        form = Open(New String("0"c, 32), {"OK"}, {"OK", AlexKey}, {"OK"})
+        Assert.Equal({"Invalid or Expired API Key ", "Enter your API key:", "API Key Saved: " & AlexKey}, Dialogs)
+        Assert.Equal(AlexKey, My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\CountryDayTracker", "APIKey", Nothing))
+    End Sub
+
+    <Fact>
+    Public Sub J3_NewerVersionOnTheServerIsAnnounced()
+        Dim data As String = IO.File.ReadAllText(DataFile)
+        Try
+            IO.File.WriteAllText(DataFile, data.Replace("""1.00""", """1.05"""))
+            form = Open(AlexKey)
+        Finally
+            IO.File.WriteAllText(DataFile, data)
+        End Try
+        Assert.Equal({"A Newer Version Available" & Environment.NewLine & "Current Version: 1" & Environment.NewLine & "Latest Version: 1.05"}, Dialogs)
+    End Sub
+
+    <Fact>
+    Public Sub J4_CountriesCompleteAndDaysCountInclusively()
+        form = Open(AlexKey)
+        Dim combo As ComboBox = Find(Of ComboBox)(form, "cmbcountry")
+        Assert.Equal(AutoCompleteMode.SuggestAppend, combo.AutoCompleteMode)
+        Assert.Equal("", combo.Text)
+        Fill(form, "Norw", -10, 3, "")
+        Assert.Equal("NO", combo.SelectedValue)
+        Assert.Equal("3", Find(Of Label)(form, "lblDays").Text)
+    End Sub
+
+    <Fact>
+    Public Sub J4_DepartureIsMovedUpToALaterArrival()
+        form = Open(AlexKey)
+        Dim departure As DateTimePicker = Find(Of DateTimePicker)(form, "cal_departure")
+        Fill(form, "Norway", -10, 3, "")
+        Find(Of DateTimePicker)(form, "cal_arrival").Value = Date.Now.AddDays(-5)
+        Assert.Equal(Date.Today.AddDays(-5), departure.Value.Date)
+        Assert.Equal("1", Find(Of Label)(form, "lblDays").Text)
+    End Sub
+
+    <Fact>
+    Public Sub J5_AddedTripClearsTheFormAndIsListed()
+        form = Open(AlexKey)
+        Fill(form, "Portugal", -20, 4, "J5 add")
+        Click(form, "btnAddTrip")
+        Assert.Equal("", Find(Of RichTextBox)(form, "txtNotes").Text)
+        Assert.Equal("", Find(Of ComboBox)(form, "cmbcountry").Text)
+        Assert.Contains($"Portugal|{Date.Today.AddDays(-20):yyyy-MM-dd}|{Date.Today.AddDays(-17):yyyy-MM-dd}|4|J5 add", Rows(form))
+        Assert.Empty(Dialogs)
+    End Sub
+
+    <Fact>
+    Public Sub J5_TripWithoutCountryIsRefused()
+        form = Open(AlexKey)
+        Find(Of RichTextBox)(form, "txtNotes").Text = "J5 no country"
+        ' No country chosen, as when the user clears the box.
+        Find(Of ComboBox)(form, "cmbcountry").SelectedIndex = -1
+        Click(form, "btnAddTrip")
+        Assert.Equal({"Unable To Save Trip"}, Dialogs)
+        Assert.Equal("J5 no country", Find(Of RichTextBox)(form, "txtNotes").Text)
+    End Sub
+
+    <Fact>
+    Public Sub J6_TripListsKeepToTheirWindow()
+        form = Open(AlexKey)
+        For Each fromDay As Integer In {-400, -300, -30}
+            Fill(form, "Chile", fromDay, 2, "J6 " & fromDay)
+            Click(form, "btnAddTrip")
+        Next
+        Dim listed = Function(button As String) As String
+                         Click(form, button)
+                         Return String.Join(",", Rows(form).Where(Function(r) r.Contains("J6 ")).Select(Function(r) r.Split("|"c).Last()))
+                     End Function
+        Assert.Equal("J6 -400,J6 -300,J6 -30", listed("btnListTrips"))
+        Assert.Equal("J6 -300,J6 -30", listed("btnListTrips1Year"))
+        Assert.Equal("J6 -30", listed("BtnListTrips6Months"))
+        Assert.False(Find(Of DataGridView)(form, "DataGridView1").Columns(0).Visible)
+    End Sub
+
+    <Fact>
+    Public Sub J7_DaysAbroadAreTotalledInTheirWindow()
+        form = Open(AlexKey)
+        For Each fromDay As Integer In {-400, -200, -10}
+            Fill(form, "Iceland", fromDay, 10, "")
+            Click(form, "btnAddTrip")
+        Next
+        Dim iceland = Function(button As String) As String
+                          Click(form, button)
+                          Return Rows(form).Single(Function(r) r.StartsWith("Iceland|"))
+                      End Function
+        Assert.Equal("Iceland|30", iceland("btn_daysabroad"))
+        Assert.Equal("Iceland|20", iceland("daysabroad_1year"))
+        Assert.Equal("Iceland|10", iceland("daysabroad_6months"))
+    End Sub
+
+    <Fact>
+    Public Sub J8_DoubleClickedTripFillsTheFormForEditing()
+        form = Open(AlexKey)
+        AddAndOpen(form, "Kenya", "J8 open")
+        Assert.Equal("Kenya", Find(Of ComboBox)(form, "cmbcountry").Text)
+        Assert.Equal("J8 open", Find(Of RichTextBox)(form, "txtNotes").Text)
+        Assert.Equal(Date.Today.AddDays(-3), Find(Of DateTimePicker)(form, "cal_arrival").Value.Date)
+        Assert.Equal(Date.Today.AddDays(-2), Find(Of DateTimePicker)(form, "cal_departure").Value.Date)
+        Assert.StartsWith("Added: " & Format(Date.Today, "yyyy-MM-dd"), Find(Of Label)(form, "lbladded").Text)
+        Assert.False(Find(Of Label)(form, "lbllastmodified").Visible)
+        Assert.True(Find(Of Button)(form, "btnUpdate").Visible And Find(Of Button)(form, "btnDiscard").Visible And Find(Of Button)(form, "btnDeleteTrip").Visible)
+        Assert.False(Find(Of Panel)(form, "pnl_actionbuttons").Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub J9_UpdatedTripIsSavedAndShowsWhenItWasUpdated()
+        form = Open(AlexKey)
+        AddAndOpen(form, "Peru", "J9 before")
+        Threading.Thread.Sleep(1100)
+        Fill(form, "Peru", -6, 5, "J9 after")
+        Click(form, "btnUpdate")
+        Assert.True(Find(Of Button)(form, "btnAddTrip").Visible)
+        Assert.True(Find(Of Panel)(form, "pnl_actionbuttons").Enabled)
+        Assert.Contains($"Peru|{Date.Today.AddDays(-6):yyyy-MM-dd}|{Date.Today.AddDays(-2):yyyy-MM-dd}|5|J9 after", Rows(form))
+        OpenRow(form, "J9 after")
+        Assert.StartsWith("Last Updated: ", Find(Of Label)(form, "lbllastmodified").Text)
+        Assert.True(Find(Of Label)(form, "lbllastmodified").Visible)
+    End Sub
+
+    <Fact>
+    Public Sub J9_NothingIsSentWhileTheCountryIsEmpty()
+        form = Open(AlexKey)
+        AddAndOpen(form, "Ghana", "J9 empty")
+        Find(Of ComboBox)(form, "cmbcountry").Text = ""
+        Find(Of RichTextBox)(form, "txtNotes").Text = "J9 changed"
+        Click(form, "btnUpdate")
+        Assert.True(Find(Of Button)(form, "btnUpdate").Visible)
+        Click(form, "btnDiscard")
+        Assert.Contains(Rows(form), Function(r) r.EndsWith("|J9 empty"))
+    End Sub
+
+    <Fact>
+    Public Sub J10_DiscardLeavesTheServersCopyAsItWas()
+        form = Open(AlexKey)
+        AddAndOpen(form, "Nepal", "J10 kept")
+        Find(Of RichTextBox)(form, "txtNotes").Text = "J10 changed"
+        Click(form, "btnDiscard")
+        Assert.True(Find(Of Button)(form, "btnAddTrip").Visible)
+        Assert.False(Find(Of Button)(form, "btnUpdate").Visible)
+        Assert.True(Find(Of Panel)(form, "pnl_actionbuttons").Enabled)
+        Assert.Contains(Rows(form), Function(r) r.EndsWith("|J10 kept"))
+        Assert.DoesNotContain(Rows(form), Function(r) r.EndsWith("|J10 changed"))
+    End Sub
+
+    <Fact>
+    Public Sub J11_YesDeletesTheTrip()
+        form = Open(AlexKey)
+        AddAndOpen(form, "Malta", "J11 yes")
+        Expect({"Yes"})
+        Click(form, "btnDeleteTrip")
+        Assert.Equal({"Are You Sure You Want To Delete Trip?"}, Dialogs)
+        Assert.True(Find(Of Button)(form, "btnAddTrip").Visible)
+        Assert.DoesNotContain(Rows(form), Function(r) r.EndsWith("|J11 yes"))
+    End Sub
+
+    <Fact>
+    Public Sub J11_NoKeepsTheTrip()
+        form = Open(AlexKey)
+        AddAndOpen(form, "Malta", "J11 no")
+        Expect({"No"})
+        Click(form, "btnDeleteTrip")
+        Assert.True(Find(Of Button)(form, "btnDeleteTrip").Visible)
+        Click(form, "btnDiscard")
+        Assert.Contains(Rows(form), Function(r) r.EndsWith("|J11 no"))
+    End Sub
+End Class
