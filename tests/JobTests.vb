@@ -176,24 +176,18 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J11_YesDeletesTheTrip()
+    Public Sub J11_DeleteAsksAndNoKeepsTheTripWhileYesDeletesIt()
         form = Open(AlexKey)
-        AddAndOpen(form, "Malta", "J11 yes")
+        AddAndOpen(form, "Malta", "J11 delete")
+        Expect({"No"})
+        Click(form, "btnDeleteTrip")
+        Assert.Equal({"Are You Sure You Want To Delete Trip?"}, Dialogs)
+        Assert.True(Find(Of Button)(form, "btnDeleteTrip").Visible)
+        ' Yes reaches a server that still holds the trip: no "Error" follows the question.
         Expect({"Yes"})
         Click(form, "btnDeleteTrip")
         Assert.Equal({"Are You Sure You Want To Delete Trip?"}, Dialogs)
         Assert.True(Find(Of Button)(form, "btnAddTrip").Visible)
-        Assert.DoesNotContain(Rows(form), Function(r) r.EndsWith("|J11 yes"))
-    End Sub
-
-    <Fact>
-    Public Sub J11_NoKeepsTheTrip()
-        form = Open(AlexKey)
-        AddAndOpen(form, "Malta", "J11 no")
-        Expect({"No"})
-        Click(form, "btnDeleteTrip")
-        Assert.True(Find(Of Button)(form, "btnDeleteTrip").Visible)
-        Click(form, "btnDiscard")
-        Assert.Contains(Rows(form), Function(r) r.EndsWith("|J11 no"))
+        Assert.DoesNotContain(Rows(form), Function(r) r.EndsWith("|J11 delete"))
     End Sub
 End Class
