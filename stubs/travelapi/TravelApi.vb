@@ -33,15 +33,14 @@ Public Module TravelApi
         Threading.Thread.Sleep(Threading.Timeout.Infinite)
     End Sub
 
-    Public Function Start(prefix As String, dataPath As String) As HttpListener
+    Public Sub Start(prefix As String, dataPath As String)
         dataFile = dataPath
         Dim listener As New HttpListener()
         listener.Prefixes.Add(prefix)
         listener.Start()
         Dim serving As New Threading.Thread(Sub() Serve(listener)) With {.IsBackground = True}
         serving.Start()
-        Return listener
-    End Function
+    End Sub
 
     Private Sub Serve(listener As HttpListener)
         While listener.IsListening
