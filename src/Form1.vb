@@ -67,8 +67,8 @@ Public Class Form1
         Dim client As New RestClient()
         Dim response As Task(Of RestResponse) = client.ExecuteAsync(request)
         Try
-            ' Throughout this form, only status 201 (Created) is treated as failure. Every other
-            ' status goes on to read the content.
+            ' Here, as in the other reads, only status 201 (Created) is treated as failure. Every
+            ' other status goes on to read the content.
             If response.Result.StatusCode <> Net.HttpStatusCode.Created Then
                 Dim latestversionNumber As Decimal = CDec(response.Result.Content)
                 If latestversionNumber > currentversion Then
@@ -121,7 +121,7 @@ Public Class Form1
         If response.Result.StatusCode <> Net.HttpStatusCode.Created Then
             ' A reply containing braces is shown with the braces stripped. For example
             ' {"name":"x"} is displayed as "name":"x".
-            If response.Result.Content.Contains("{") Then
+            If response.Result.Content?.Contains("{") Then
                 Dim cleaneddata As String = response.Result.Content
                 cleaneddata = Replace(cleaneddata, "{", "")
                 cleaneddata = Replace(cleaneddata, "}", "")
@@ -145,7 +145,7 @@ Public Class Form1
     End Sub
     ''' <summary>
     ''' Sends the country code, not the display name, and dates without time of day. The form is
-    ''' reset only when the status is not 201.
+    ''' reset only on a successful status other than 201.
     ''' </summary>
     Private Sub AddTrip()
         Dim uri As New System.Uri(apiurl & "/api/create_user_trip")
@@ -159,7 +159,7 @@ Public Class Form1
         request.AddParameter("notes", txtNotes.Text)
         Dim client As New RestClient()
         Dim response As Task(Of RestResponse) = client.ExecuteAsync(request)
-        If response.Result.StatusCode <> Net.HttpStatusCode.Created Then
+        If response.Result.IsSuccessful AndAlso response.Result.StatusCode <> Net.HttpStatusCode.Created Then
             txtNotes.Text = ""
             cal_arrival.Value = Date.Now
             cal_departure.Value = Date.Now
@@ -495,6 +495,7 @@ Public Class Form1
                 MsgBox("Error")
             End If
         Catch ex As Exception
+            DataGridView1.DataSource = Nothing
             DataGridView1.Rows.Clear()
             DataGridView1.Refresh()
 
@@ -566,7 +567,7 @@ Public Class Form1
 
         ' A reply of four characters or fewer, such as an empty array "[]", is ignored without any
         ' message.
-        If response.Result.Content.Length > 4 Then
+        If Len(response.Result.Content) > 4 Then
             ' Deserialize the JSON response into a List(Of trip)
             Dim deserializedTrips As List(Of trip) = JsonConvert.DeserializeObject(Of List(Of trip))(response.Result.Content)
 
@@ -636,7 +637,7 @@ Public Class Form1
             request.AddParameter(Of Integer)("tripid", currenttripid)
             Dim client As New RestClient()
             Dim response As Task(Of RestResponse) = client.ExecuteAsync(request)
-            If response.Result.StatusCode <> Net.HttpStatusCode.Created Then
+            If response.Result.IsSuccessful AndAlso response.Result.StatusCode <> Net.HttpStatusCode.Created Then
                 txtNotes.Text = ""
                 cal_arrival.Value = Date.Now
                 cal_departure.Value = Date.Now
@@ -700,9 +701,9 @@ Public Class Form1
                 request.AddParameter(Of Integer)("tripid", currenttripid)
                 Dim client As New RestClient()
                 Dim response As Task(Of RestResponse) = client.ExecuteAsync(request)
-                ' Edit mode is reset only on success. On a 201 status the trip stays loaded so the
-                ' user can retry or discard.
-                If response.Result.StatusCode <> Net.HttpStatusCode.Created Then
+                ' Edit mode is reset only on success. On a 201 or failed status the trip stays loaded
+                ' so the user can retry or discard.
+                If response.Result.IsSuccessful AndAlso response.Result.StatusCode <> Net.HttpStatusCode.Created Then
                     btnAddTrip.Visible = True
                     btnDiscard.Visible = False
                     btnDeleteTrip.Visible = False

@@ -23,9 +23,12 @@ Public Module Driver
     ''' type, if any), and shows the form, which runs Form1_Load.
     ''' </summary>
     Public Function Open(apiKey As String, ParamArray answers As String()()) As Form1
+        Return Open(New Form1(), apiKey, answers)
+    End Function
+
+    Public Function Open(form As Form1, apiKey As String, ParamArray answers As String()()) As Form1
         Dim store As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\CountryDayTracker")
         If apiKey Is Nothing Then store.DeleteValue("APIKey", False) Else store.SetValue("APIKey", apiKey)
-        Dim form As New Form1()
         Expect(answers)
         form.Show()
         Return form
@@ -53,6 +56,14 @@ Public Module Driver
             dialog.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = reply(0)).PerformClick()
         Next
     End Sub
+
+    ''' <summary>
+    ''' Points the form at an address where no server listens, as when the server can't be reached.
+    ''' </summary>
+    Public Function CutOff(form As Form1) As Form1
+        GetType(Form1).GetField("apiurl", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(form, "http://127.0.0.1:9")
+        Return form
+    End Function
 
     Public Function Find(Of T As Control)(form As Form, name As String) As T
         Return CType(form.Controls.Find(name, True).Single(), T)

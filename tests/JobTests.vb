@@ -34,6 +34,13 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub J2_UnreachableServerStillOpensTheForm()
+        form = Open(CutOff(New Form1()), AlexKey)
+        Assert.True(form.Visible)
+        Assert.Equal("---", Find(Of Label)(form, "lblCurrentUser").Text)
+    End Sub
+
+    <Fact>
     Public Sub J3_NewerVersionOnTheServerIsAnnounced()
         Dim data As String = IO.File.ReadAllText(DataFile)
         Try
@@ -89,6 +96,15 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub J5_TripTheServerDoesNotTakeStaysInTheForm()
+        form = CutOff(Open(AlexKey))
+        Fill(form, "Spain", -5, 2, "J5 unsent")
+        Click(form, "btnAddTrip")
+        Assert.Equal({"Unable To Save Trip"}, Dialogs)
+        Assert.Equal("J5 unsent", Find(Of RichTextBox)(form, "txtNotes").Text)
+    End Sub
+
+    <Fact>
     Public Sub J6_TripListsKeepToTheirWindow()
         form = Open(AlexKey)
         For Each fromDay As Integer In {-400, -300, -30}
@@ -133,6 +149,9 @@ Public Class JobTests
         Assert.False(Find(Of Label)(form, "lbllastmodified").Visible)
         Assert.True(Find(Of Button)(form, "btnUpdate").Visible And Find(Of Button)(form, "btnDiscard").Visible And Find(Of Button)(form, "btnDeleteTrip").Visible)
         Assert.False(Find(Of Panel)(form, "pnl_actionbuttons").Enabled)
+        ' A server that can't be reached sends no reply to read.
+        OpenRow(CutOff(form), "J8 open")
+        Assert.Equal("J8 open", Find(Of RichTextBox)(form, "txtNotes").Text)
     End Sub
 
     <Fact>
@@ -163,6 +182,16 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub J9_UpdateTheServerDoesNotTakeStaysInTheForm()
+        form = Open(AlexKey)
+        AddAndOpen(form, "Cuba", "J9 before")
+        Find(Of RichTextBox)(CutOff(form), "txtNotes").Text = "J9 unsent"
+        Click(form, "btnUpdate")
+        Assert.Equal({"Unable To Save Trip"}, Dialogs)
+        Assert.Equal("J9 unsent", Find(Of RichTextBox)(form, "txtNotes").Text)
+    End Sub
+
+    <Fact>
     Public Sub J10_DiscardLeavesTheServersCopyAsItWas()
         form = Open(AlexKey)
         AddAndOpen(form, "Nepal", "J10 kept")
@@ -189,5 +218,15 @@ Public Class JobTests
         Assert.Equal({"Are You Sure You Want To Delete Trip?"}, Dialogs)
         Assert.True(Find(Of Button)(form, "btnAddTrip").Visible)
         Assert.DoesNotContain(Rows(form), Function(r) r.EndsWith("|J11 delete"))
+    End Sub
+
+    <Fact>
+    Public Sub J11_DeleteTheServerDoesNotTakeKeepsTheTripOpen()
+        form = Open(AlexKey)
+        AddAndOpen(form, "Fiji", "J11 kept")
+        Expect({"Yes"})
+        Click(CutOff(form), "btnDeleteTrip")
+        Assert.Equal({"Are You Sure You Want To Delete Trip?", "Error"}, Dialogs)
+        Assert.True(Find(Of Button)(form, "btnDeleteTrip").Visible)
     End Sub
 End Class
