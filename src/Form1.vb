@@ -178,9 +178,7 @@ Public Class Form1
         Dim dep As DateTime = Convert.ToDateTime(cal_departure.Text)
         Dim totaldays As TimeSpan = dep.Subtract(arr)
         ' Adds one so that both the arrival day and the departure day are counted.
-        Dim daysInt As Integer = (Convert.ToInt32(totaldays.Days)) + 1
-
-        lblDays.Text = daysInt
+        lblDays.Text = totaldays.Days + 1
     End Sub
     ''' <summary>
     ''' The "id" column holds ISO 3166-1 alpha-2 codes and is sent to the server. The "country"
