@@ -574,27 +574,19 @@ Public Class Form1
 
             ' Check if the trip was found
             If matchingTrip IsNot Nothing Then
-                ' Access the properties of the trip object
-                Dim tripId As Integer = matchingTrip.tripid
-                Dim arriveDate As String = matchingTrip.arrive_date
-                Dim departDate As String = matchingTrip.depart_date
-                Dim country As String = matchingTrip.country
-                Dim notes As String = matchingTrip.notes
-                Dim datecreated As String = matchingTrip.date_created
-                Dim datelastupdated As String = matchingTrip.date_lastupdated
-                txtNotes.Text = notes
+                txtNotes.Text = matchingTrip.notes
                 ' set country combo to country and show it as selected.
-                cmbcountry.SelectedIndex = cmbcountry.FindString(country)
+                cmbcountry.SelectedIndex = cmbcountry.FindString(matchingTrip.country)
                 ' Arrival is set first so that departure's MinDate follows it before departure is
                 ' assigned. The strings are converted to dates using the current culture.
-                cal_arrival.Value = arriveDate
-                cal_departure.Value = departDate
+                cal_arrival.Value = matchingTrip.arrive_date
+                cal_departure.Value = matchingTrip.depart_date
 
-                lbladded.Text = "Added: " & datecreated
+                lbladded.Text = "Added: " & matchingTrip.date_created
                 ' The dates are compared as strings, so "Last Updated" appears only when the
                 ' server's two values differ in text.
-                If datelastupdated <> datecreated Then
-                    lbllastmodified.Text = "Last Updated: " & datelastupdated
+                If matchingTrip.date_lastupdated <> matchingTrip.date_created Then
+                    lbllastmodified.Text = "Last Updated: " & matchingTrip.date_lastupdated
                     lbllastmodified.Visible = True
                 Else
                     lbllastmodified.Visible = False
@@ -610,7 +602,7 @@ Public Class Form1
                 pnl_actionbuttons.Enabled = False
                 ' If no list entry matched, the server's country value is shown as plain text.
                 If cmbcountry.Text = "" Then
-                    cmbcountry.Text = country
+                    cmbcountry.Text = matchingTrip.country
                 End If
             Else
                 ' Trip not found
