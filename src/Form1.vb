@@ -642,7 +642,6 @@ Public Class Form1
             btnDiscard.Visible = False
             btnDeleteTrip.Visible = False
             btnUpdate.Visible = False
-            currenttripid = 0
             lbllastmodified.Visible = False
             lbladded.Visible = False
             ListTrips(99999)
