@@ -1,8 +1,8 @@
 ''' <summary>
-''' One test for each job of Form1 (J1 to J11), then the rules that the jobs rest on. Each shows
-''' Form1 against the travel server stand-in and reads the result from the window or the dialogs.
+''' One test for each thing that Form1 does, then the rules that it rests on. Each shows Form1
+''' against the travel server stand-in and reads the result from the window or the dialogs.
 ''' </summary>
-Public Class JobTests
+Public Class Form1Tests
     Implements IDisposable
 
     Private form As Form1
@@ -12,7 +12,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J1_WithNoKeyStoredAsksAndSavesA32CharacterKey()
+    Public Sub WithNoKeyStoredAsksAndSavesA32CharacterKey()
         form = Open(Nothing, {"OK", AlexKey}, {"OK"})
         Assert.Equal({"Enter your API key:", "API Key Saved: " & AlexKey}, Dialogs)
         Assert.Equal(AlexKey, My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\CountryDayTracker", "APIKey", Nothing))
@@ -20,28 +20,28 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J2_StoredKeyShowsTheRegisteredUserWithoutAsking()
+    Public Sub StoredKeyShowsTheRegisteredUserWithoutAsking()
         form = Open(AlexKey)
         Assert.Equal("""name"":""Alex Traveller"",""email"":""alex@example.com""", Find(Of Label)(form, "lblCurrentUser").Text)
         Assert.Empty(Dialogs)
     End Sub
 
     <Fact>
-    Public Sub J2_KeyTheServerDoesNotKnowIsClearedAndAskedAgain()
+    Public Sub KeyTheServerDoesNotKnowIsClearedAndAskedAgain()
         form = Open(New String("0"c, 32), {"OK"}, {"OK", AlexKey}, {"OK"})
         Assert.Equal({"Invalid or Expired API Key ", "Enter your API key:", "API Key Saved: " & AlexKey}, Dialogs)
         Assert.Equal(AlexKey, My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\CountryDayTracker", "APIKey", Nothing))
     End Sub
 
     <Fact>
-    Public Sub J2_UnreachableServerStillOpensTheForm()
+    Public Sub UnreachableServerStillOpensTheForm()
         form = Open(CutOff(New Form1()), AlexKey)
         Assert.True(form.Visible)
         Assert.Equal("---", Find(Of Label)(form, "lblCurrentUser").Text)
     End Sub
 
     <Fact>
-    Public Sub J3_NewerVersionOnTheServerIsAnnounced()
+    Public Sub NewerVersionOnTheServerIsAnnounced()
         Dim data As String = IO.File.ReadAllText(DataFile)
         Try
             IO.File.WriteAllText(DataFile, data.Replace("""1.00""", """1.05"""))
@@ -53,7 +53,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J4_CountriesCompleteAndDaysCountInclusively()
+    Public Sub CountriesCompleteAndDaysCountInclusively()
         form = Open(AlexKey)
         Dim combo As ComboBox = Find(Of ComboBox)(form, "cmbcountry")
         Assert.Equal(AutoCompleteMode.SuggestAppend, combo.AutoCompleteMode)
@@ -64,7 +64,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J4_DepartureIsMovedUpToALaterArrival()
+    Public Sub DepartureIsMovedUpToALaterArrival()
         form = Open(AlexKey)
         Dim departure As DateTimePicker = Find(Of DateTimePicker)(form, "cal_departure")
         Fill(form, "Norway", -10, 3, "")
@@ -74,55 +74,55 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J5_AddedTripClearsTheFormAndIsListed()
+    Public Sub AddedTripClearsTheFormAndIsListed()
         form = Open(AlexKey)
-        Fill(form, "Portugal", -20, 4, "J5 add")
+        Fill(form, "Portugal", -20, 4, "added")
         Click(form, "btnAddTrip")
         Assert.Equal("", Find(Of RichTextBox)(form, "txtNotes").Text)
         Assert.Equal("", Find(Of ComboBox)(form, "cmbcountry").Text)
-        Assert.Contains($"Portugal|{Date.Today.AddDays(-20):yyyy-MM-dd}|{Date.Today.AddDays(-17):yyyy-MM-dd}|4|J5 add", Rows(form))
+        Assert.Contains($"Portugal|{Date.Today.AddDays(-20):yyyy-MM-dd}|{Date.Today.AddDays(-17):yyyy-MM-dd}|4|added", Rows(form))
         Assert.Empty(Dialogs)
     End Sub
 
     <Fact>
-    Public Sub J5_TripWithoutCountryIsRefused()
+    Public Sub TripWithoutCountryIsRefused()
         form = Open(AlexKey)
-        Find(Of RichTextBox)(form, "txtNotes").Text = "J5 no country"
+        Find(Of RichTextBox)(form, "txtNotes").Text = "no country"
         ' No country chosen, as when the user clears the box.
         Find(Of ComboBox)(form, "cmbcountry").SelectedIndex = -1
         Click(form, "btnAddTrip")
         Assert.Equal({"Unable To Save Trip"}, Dialogs)
-        Assert.Equal("J5 no country", Find(Of RichTextBox)(form, "txtNotes").Text)
+        Assert.Equal("no country", Find(Of RichTextBox)(form, "txtNotes").Text)
     End Sub
 
     <Fact>
-    Public Sub J5_TripTheServerDoesNotTakeStaysInTheForm()
+    Public Sub TripTheServerDoesNotAddStaysInTheForm()
         form = CutOff(Open(AlexKey))
-        Fill(form, "Spain", -5, 2, "J5 unsent")
+        Fill(form, "Spain", -5, 2, "add not sent")
         Click(form, "btnAddTrip")
         Assert.Equal({"Unable To Save Trip"}, Dialogs)
-        Assert.Equal("J5 unsent", Find(Of RichTextBox)(form, "txtNotes").Text)
+        Assert.Equal("add not sent", Find(Of RichTextBox)(form, "txtNotes").Text)
     End Sub
 
     <Fact>
-    Public Sub J6_TripListsKeepToTheirWindow()
+    Public Sub TripListsKeepToTheirWindow()
         form = Open(AlexKey)
         For Each fromDay As Integer In {-400, -300, -30}
-            Fill(form, "Chile", fromDay, 2, "J6 " & fromDay)
+            Fill(form, "Chile", fromDay, 2, "window " & fromDay)
             Click(form, "btnAddTrip")
         Next
         Dim listed = Function(button As String) As String
                          Click(form, button)
-                         Return String.Join(",", Rows(form).Where(Function(r) r.Contains("J6 ")).Select(Function(r) r.Split("|"c).Last()))
+                         Return String.Join(",", Rows(form).Where(Function(r) r.Contains("window ")).Select(Function(r) r.Split("|"c).Last()))
                      End Function
-        Assert.Equal("J6 -400,J6 -300,J6 -30", listed("btnListTrips"))
-        Assert.Equal("J6 -300,J6 -30", listed("btnListTrips1Year"))
-        Assert.Equal("J6 -30", listed("BtnListTrips6Months"))
+        Assert.Equal("window -400,window -300,window -30", listed("btnListTrips"))
+        Assert.Equal("window -300,window -30", listed("btnListTrips1Year"))
+        Assert.Equal("window -30", listed("BtnListTrips6Months"))
         Assert.False(Find(Of DataGridView)(form, "DataGridView1").Columns(0).Visible)
     End Sub
 
     <Fact>
-    Public Sub J7_DaysAbroadAreTotalledInTheirWindow()
+    Public Sub DaysAbroadAreTotalledInTheirWindow()
         form = Open(AlexKey)
         For Each fromDay As Integer In {-400, -200, -10}
             Fill(form, "Iceland", fromDay, 10, "")
@@ -138,11 +138,11 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub J8_DoubleClickedTripFillsTheFormForEditing()
+    Public Sub DoubleClickedTripFillsTheFormForEditing()
         form = Open(AlexKey)
-        AddAndOpen(form, "Kenya", "J8 open")
+        AddAndOpen(form, "Kenya", "opened")
         Assert.Equal("Kenya", Find(Of ComboBox)(form, "cmbcountry").Text)
-        Assert.Equal("J8 open", Find(Of RichTextBox)(form, "txtNotes").Text)
+        Assert.Equal("opened", Find(Of RichTextBox)(form, "txtNotes").Text)
         Assert.Equal(Date.Today.AddDays(-3), Find(Of DateTimePicker)(form, "cal_arrival").Value.Date)
         Assert.Equal(Date.Today.AddDays(-2), Find(Of DateTimePicker)(form, "cal_departure").Value.Date)
         Assert.StartsWith("Added: " & Format(Date.Today, "yyyy-MM-dd"), Find(Of Label)(form, "lbladded").Text)
@@ -150,64 +150,64 @@ Public Class JobTests
         Assert.True(Find(Of Button)(form, "btnUpdate").Visible And Find(Of Button)(form, "btnDiscard").Visible And Find(Of Button)(form, "btnDeleteTrip").Visible)
         Assert.False(Find(Of Panel)(form, "pnl_actionbuttons").Enabled)
         ' A server that can't be reached sends no reply to read.
-        OpenRow(CutOff(form), "J8 open")
-        Assert.Equal("J8 open", Find(Of RichTextBox)(form, "txtNotes").Text)
+        OpenRow(CutOff(form), "opened")
+        Assert.Equal("opened", Find(Of RichTextBox)(form, "txtNotes").Text)
     End Sub
 
     <Fact>
-    Public Sub J9_UpdatedTripIsSavedAndShowsWhenItWasUpdated()
+    Public Sub UpdatedTripIsSavedAndShowsWhenItWasUpdated()
         form = Open(AlexKey)
-        AddAndOpen(form, "Peru", "J9 before")
+        AddAndOpen(form, "Peru", "before update")
         Threading.Thread.Sleep(1100)
-        Fill(form, "Peru", -6, 5, "J9 after")
+        Fill(form, "Peru", -6, 5, "after update")
         Click(form, "btnUpdate")
         Assert.True(Find(Of Button)(form, "btnAddTrip").Visible)
         Assert.True(Find(Of Panel)(form, "pnl_actionbuttons").Enabled)
-        Assert.Contains($"Peru|{Date.Today.AddDays(-6):yyyy-MM-dd}|{Date.Today.AddDays(-2):yyyy-MM-dd}|5|J9 after", Rows(form))
-        OpenRow(form, "J9 after")
+        Assert.Contains($"Peru|{Date.Today.AddDays(-6):yyyy-MM-dd}|{Date.Today.AddDays(-2):yyyy-MM-dd}|5|after update", Rows(form))
+        OpenRow(form, "after update")
         Assert.StartsWith("Last Updated: ", Find(Of Label)(form, "lbllastmodified").Text)
         Assert.True(Find(Of Label)(form, "lbllastmodified").Visible)
     End Sub
 
     <Fact>
-    Public Sub J9_NothingIsSentWhileTheCountryIsEmpty()
+    Public Sub UpdateSendsNothingWhileTheCountryIsEmpty()
         form = Open(AlexKey)
-        AddAndOpen(form, "Ghana", "J9 empty")
+        AddAndOpen(form, "Ghana", "empty country")
         Find(Of ComboBox)(form, "cmbcountry").Text = ""
-        Find(Of RichTextBox)(form, "txtNotes").Text = "J9 changed"
+        Find(Of RichTextBox)(form, "txtNotes").Text = "change not sent"
         Click(form, "btnUpdate")
         Assert.True(Find(Of Button)(form, "btnUpdate").Visible)
         Click(form, "btnDiscard")
-        Assert.Contains(Rows(form), Function(r) r.EndsWith("|J9 empty"))
+        Assert.Contains(Rows(form), Function(r) r.EndsWith("|empty country"))
     End Sub
 
     <Fact>
-    Public Sub J9_UpdateTheServerDoesNotTakeStaysInTheForm()
+    Public Sub UpdateTheServerDoesNotTakeStaysInTheForm()
         form = Open(AlexKey)
-        AddAndOpen(form, "Cuba", "J9 before")
-        Find(Of RichTextBox)(CutOff(form), "txtNotes").Text = "J9 unsent"
+        AddAndOpen(form, "Cuba", "before failed update")
+        Find(Of RichTextBox)(CutOff(form), "txtNotes").Text = "update not sent"
         Click(form, "btnUpdate")
         Assert.Equal({"Unable To Save Trip"}, Dialogs)
-        Assert.Equal("J9 unsent", Find(Of RichTextBox)(form, "txtNotes").Text)
+        Assert.Equal("update not sent", Find(Of RichTextBox)(form, "txtNotes").Text)
     End Sub
 
     <Fact>
-    Public Sub J10_DiscardLeavesTheServersCopyAsItWas()
+    Public Sub DiscardLeavesTheServersCopyAsItWas()
         form = Open(AlexKey)
-        AddAndOpen(form, "Nepal", "J10 kept")
-        Find(Of RichTextBox)(form, "txtNotes").Text = "J10 changed"
+        AddAndOpen(form, "Nepal", "kept on discard")
+        Find(Of RichTextBox)(form, "txtNotes").Text = "discarded change"
         Click(form, "btnDiscard")
         Assert.True(Find(Of Button)(form, "btnAddTrip").Visible)
         Assert.False(Find(Of Button)(form, "btnUpdate").Visible)
         Assert.True(Find(Of Panel)(form, "pnl_actionbuttons").Enabled)
-        Assert.Contains(Rows(form), Function(r) r.EndsWith("|J10 kept"))
-        Assert.DoesNotContain(Rows(form), Function(r) r.EndsWith("|J10 changed"))
+        Assert.Contains(Rows(form), Function(r) r.EndsWith("|kept on discard"))
+        Assert.DoesNotContain(Rows(form), Function(r) r.EndsWith("|discarded change"))
     End Sub
 
     <Fact>
-    Public Sub J11_DeleteAsksAndNoKeepsTheTripWhileYesDeletesIt()
+    Public Sub DeleteAsksAndNoKeepsTheTripWhileYesDeletesIt()
         form = Open(AlexKey)
-        AddAndOpen(form, "Malta", "J11 delete")
+        AddAndOpen(form, "Malta", "to delete")
         Expect({"No"})
         Click(form, "btnDeleteTrip")
         Assert.Equal({"Are You Sure You Want To Delete Trip?"}, Dialogs)
@@ -217,13 +217,13 @@ Public Class JobTests
         Click(form, "btnDeleteTrip")
         Assert.Equal({"Are You Sure You Want To Delete Trip?"}, Dialogs)
         Assert.True(Find(Of Button)(form, "btnAddTrip").Visible)
-        Assert.DoesNotContain(Rows(form), Function(r) r.EndsWith("|J11 delete"))
+        Assert.DoesNotContain(Rows(form), Function(r) r.EndsWith("|to delete"))
     End Sub
 
     <Fact>
-    Public Sub J11_DeleteTheServerDoesNotTakeKeepsTheTripOpen()
+    Public Sub DeleteTheServerDoesNotTakeKeepsTheTripOpen()
         form = Open(AlexKey)
-        AddAndOpen(form, "Fiji", "J11 kept")
+        AddAndOpen(form, "Fiji", "delete not sent")
         Expect({"Yes"})
         Click(CutOff(form), "btnDeleteTrip")
         Assert.Equal({"Are You Sure You Want To Delete Trip?", "Error"}, Dialogs)
